@@ -1,4 +1,5 @@
 Namespace CustomControl
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ActivityBar
     Inherits System.Windows.Forms.UserControl
 

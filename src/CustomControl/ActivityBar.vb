@@ -17,12 +17,12 @@ Public Class ActivityBar
     Private frameImage As Image
 
 #Region " Properties "
-    Private _blockWidth As Integer
+    Private _blockWidth As Integer = 40
     Private _update As Boolean
     Private _needsUpdate As Boolean
     Private _reverse As Boolean
     Private _reversing As Boolean
-    Private _Speed As Integer
+    Private _Speed As Integer = 25
 #End Region
 
 #Region "Traperment Properties"
@@ -79,6 +79,36 @@ Public Class ActivityBar
         gp.AddArc(0, 0, 4, 4, 180, 90)
 
         pe.Graphics.DrawPath(p, gp)
+    End Sub
+
+    ''' <summary>
+    ''' Background loop run by Start until StopActivity aborts the thread. Each step moves the block
+    ''' along the bar, turning back at either end, repaints it and waits Speed milliseconds. With
+    ''' NeedsUpdate set, the block moves only after UpdateBar has been called.
+    ''' </summary>
+    Private Sub Activate()
+        Do
+            If Not _needsUpdate OrElse _update Then
+                _update = False
+                If frameImage Is Nothing Then frameImage = blockImage.Images(0)
+                Dim x As Integer = rect.X
+                If _reversing Then x -= 4 Else x += 4
+                If x >= Width - _blockWidth - 2 Then
+                    x = Width - _blockWidth - 2
+                    _reversing = True
+                ElseIf x <= 2 Then
+                    x = 2
+                    _reversing = False
+                End If
+                rect = New Rectangle(x, 2, _blockWidth, Height - 4)
+                ' The repaint is handed to the control's own thread.
+                Try
+                    If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Invalidate))
+                Catch ex As InvalidOperationException
+                End Try
+            End If
+            Thread.Sleep(_Speed)
+        Loop
     End Sub
 
 #Region "Public Methods"

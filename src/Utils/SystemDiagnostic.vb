@@ -297,6 +297,7 @@ Namespace Utils
             ' variable is the shared objMgmt field.
             For Each objMgmt In objProc.Get()
                 _ProcName = LTrim(CStr(objMgmt("Name")))
+                _ProcFamilyName = CStr(objMgmt("Caption"))
                 Exit Sub
             Next objMgmt
             _ProcName = String.Empty

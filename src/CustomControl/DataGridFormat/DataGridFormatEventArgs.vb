@@ -4,8 +4,17 @@ Imports System.Drawing
 
 
 Namespace CustomControl.DataGridFormat
-Public Delegate Sub FormatCellEventHandler(ByVal sender As Object, ByVal e As DataGridFormatCellEventArgs)
-Public Delegate Sub FormatCellImageEventHandler(ByVal sender As Object, ByVal e As DataGridFormatImageCellEventArgs)
+''' <summary>
+''' Passed to SetCellFormat handlers: the cell's Row and Column, its font and brushes, which a
+''' handler may replace, or UseBaseClassDrawing to keep the grid's own. These members come from
+''' the image-cell arguments; ImageIndex is not used for a text cell.
+''' </summary>
+Public Class DataGridFormatCellEventArgs
+    Inherits DataGridFormatImageCellEventArgs
+    Public Sub New(ByVal row As Integer, ByVal col As Integer, ByVal font1 As Font, ByVal backBrush As Brush, ByVal foreBrush As Brush)
+        MyBase.New(row, col, font1, backBrush, foreBrush, False)
+    End Sub
+End Class
 
 ''' <summary>
 ''' Passed to SetCellImageFormat handlers. A handler picks the bitmap by setting ImageIndex and may
