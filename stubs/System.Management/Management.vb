@@ -62,11 +62,12 @@ Public Class ManagementObjectSearcher
         Dim row As New ManagementObject
         Select Case wmiClass.ToLowerInvariant()
             Case "win32_operatingsystem"
-                row("Name") = OsRelease("PRETTY_NAME") & "|/|" & RootDevice()
+                Dim windowsDir As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows)
+                row("Name") = OsRelease("PRETTY_NAME") & "|" & windowsDir & "|" & RootDevice()
                 row("Version") = Environment.OSVersion.Version.ToString()
                 row("CSDVersion") = Nothing
                 row("CSName") = Environment.MachineName
-                row("WindowsDirectory") = "/"
+                row("WindowsDirectory") = windowsDir
                 row("FreePhysicalMemory") = MemInfo("MemAvailable")
                 row("TotalVirtualMemorySize") = MemInfo("MemTotal") + MemInfo("SwapTotal")
                 row("FreeVirtualMemory") = MemInfo("MemAvailable") + MemInfo("SwapFree")
