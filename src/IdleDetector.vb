@@ -23,7 +23,7 @@ Public Class IdleDetector
     Public Shared Function UnhookWindowsHookEx(ByVal idHook As Integer) As Boolean
     End Function
 
-    Private Shared hHook As Integer = 0
+    Private hHook As Integer = 0
 
     Public Sub New()
         StartHook()
@@ -40,6 +40,7 @@ Public Class IdleDetector
     ' Installs the mouse hook for the current thread 
     Public Sub StartHook()
         Try
+            If hHook <> 0 Then StopHook()
             hookproc = AddressOf MouseHookProc
             hHook = SetWindowsHookEx(WH_MOUSE, hookproc, IntPtr.Zero, AppDomain.GetCurrentThreadId())
         Catch ex As Exception

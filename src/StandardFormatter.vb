@@ -29,15 +29,15 @@ Public Module StandardFormatter
     Public Function GetAmountString(ByVal amount As Decimal, ByVal decimalPoint As Byte) As String
         Select Case decimalPoint
             Case 0
-                Return Format(amount, "#,###")
+                Return Format(amount, "#,##0")
             Case 1
-                Return Format(amount, "#,###.0")
+                Return Format(amount, "#,##0.0")
             Case 2
-                Return Format(amount, "#,###.00")
+                Return Format(amount, "#,##0.00")
             Case 3
-                Return Format(amount, "#,###.000")
+                Return Format(amount, "#,##0.000")
             Case 4
-                Return Format(amount, "#,###.0000")
+                Return Format(amount, "#,##0.0000")
             Case Else
                 Return amount.ToString
         End Select

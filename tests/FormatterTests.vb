@@ -16,6 +16,8 @@ Public Class FormatterTests
         Assert.Equal("1,234,567.89", StandardFormatter.GetAmountString(1234567.891D, 2))
         Assert.Equal("1,234,567.8910", StandardFormatter.GetAmountString(1234567.891D, 4))
         Assert.Equal("1234567.891", StandardFormatter.GetAmountString(1234567.891D, 5))
+        Assert.Equal("0", StandardFormatter.GetAmountString(0D, 0))
+        Assert.Equal("0.50", StandardFormatter.GetAmountString(0.5D, 2))
     End Sub
 
     <Fact>

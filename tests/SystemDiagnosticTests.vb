@@ -13,7 +13,7 @@ Public Class SystemDiagnosticTests
         Assert.Equal(Environment.MachineName, Diagnostic.ComputerName)
         Assert.Equal(Environment.UserDomainName & "\" & Environment.UserName, Diagnostic.LogOnUser)
         Assert.Equal(Math.Ceiling(memoryKB / 1024), Diagnostic.TotalPhysicalMemory)
-        Assert.Contains(DriveInfo.GetDrives(), Function(d) d.DriveType = DriveType.Fixed AndAlso Math.Ceiling(d.TotalSize / 1024 / 1024).ToString() = Diagnostic.TotalDiskSpace)
+        Assert.Equal(DriveInfo.GetDrives().Where(Function(d) d.DriveType = DriveType.Fixed).Sum(Function(d) Math.Ceiling(d.TotalSize / 1024 / 1024)).ToString(), Diagnostic.TotalDiskSpace)
         Assert.NotEmpty(Diagnostic.ProcessorName)
         Assert.Contains(" Family ", Diagnostic.ProcessorFamilyName)
         Assert.Contains(Diagnostic.OsName, File.ReadAllText("/etc/os-release"))

@@ -79,6 +79,8 @@ Public Class ActivityBar
         gp.AddArc(0, 0, 4, 4, 180, 90)
 
         pe.Graphics.DrawPath(p, gp)
+        p.Dispose()
+        gp.Dispose()
     End Sub
 
     ''' <summary>

@@ -100,10 +100,11 @@ Public Class ColorPanel
 
             sbdevent.Graphics.DrawString(Me.Text, _f, fb, newRect, newFont)
 
-            ' The brushes are created on every paint and released here. The font is not disposed
-            ' because it belongs to the panel or the event.
+            ' The brushes and the string format are created on every paint and released here. The
+            ' font is not disposed because it belongs to the panel or the event.
             fb.Dispose()
             bb.Dispose()
+            newFont.Dispose()
 
         End If
     End Sub

@@ -418,9 +418,9 @@ Namespace Utils
 
             For Each objMgmt In systemNodes
                 ' Bytes to MB, rounded up: 1,610,612,737 bytes gives 1537, because any partial
-                ' megabyte counts as a whole one.
-                _TotalFreeDiskSpace = Math.Ceiling(CDbl(objMgmt("FreeSpace").ToString()) / 1024 / 1024)
-                _TotalDiskSpace = Math.Ceiling(CDbl(objMgmt("Size").ToString()) / 1024 / 1024)
+                ' megabyte counts as a whole one. Each disk is added to the totals.
+                _TotalFreeDiskSpace = Val(_TotalFreeDiskSpace) + Math.Ceiling(CDbl(objMgmt("FreeSpace").ToString()) / 1024 / 1024)
+                _TotalDiskSpace = Val(_TotalDiskSpace) + Math.Ceiling(CDbl(objMgmt("Size").ToString()) / 1024 / 1024)
             Next objMgmt
         End Sub
 
@@ -441,7 +441,7 @@ Namespace Utils
                 ' New Uri throws on null or malformed text, and that error is reported the same
                 ' way as a network failure.
                 Req = Net.WebRequest.Create(New Uri(target))
-                Req.GetResponse()
+                Req.GetResponse().Close()
                 ' The trailing hyphen is part of the returned text.
                 Return "Internet Connection has been found-"
             Catch ex As Exception

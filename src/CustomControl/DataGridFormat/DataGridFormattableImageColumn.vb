@@ -92,6 +92,7 @@ Public Class DataGridFormattableImageColumn
         End If
         ' Restore the Graphics clip region
         g.Clip = saveClip
+        saveClip.Dispose()
     End Sub
     ''' <summary>
     ''' This is left empty so a cell never enters edit mode.
