@@ -63,13 +63,13 @@ Public Class SrvMailMessage
         _IsFormatHtml = False
     End Sub
     Public Function ToMail(ByVal mailFrom As String) As System.Net.Mail.MailMessage
-        Dim exp As New System.Net.Mail.MailMessage(mailFrom, MailTo)
+        Dim mail As New System.Net.Mail.MailMessage(mailFrom, MailTo)
 
-        exp.Body = Body
-        exp.IsBodyHtml = IsFormatHtml
-        exp.From = New MailAddress(mailFrom)
-        exp.Subject = Subject
+        mail.Body = Body
+        mail.IsBodyHtml = IsFormatHtml
+        mail.From = New MailAddress(mailFrom)
+        mail.Subject = Subject
 
-        ToMail = exp
+        ToMail = mail
     End Function
 End Class

@@ -61,16 +61,16 @@ Public Class ColorPanel
 
         ' The bar raises DrawItem for every owner-drawn panel, so other panels are skipped here.
         If (sbdevent.Panel.Equals(Me)) Then
-            Dim newFont As StringFormat = New StringFormat()
+            Dim textFormat As StringFormat = New StringFormat()
             If Me.Alignment = HorizontalAlignment.Left Then
-                newFont.Alignment = StringAlignment.Near
+                textFormat.Alignment = StringAlignment.Near
             ElseIf Me.Alignment = HorizontalAlignment.Center Then
-                newFont.Alignment = StringAlignment.Center
+                textFormat.Alignment = StringAlignment.Center
             ElseIf Me.Alignment = HorizontalAlignment.Right Then
-                newFont.Alignment = StringAlignment.Far
+                textFormat.Alignment = StringAlignment.Far
             End If
             ' Text is always vertically centred, whatever the horizontal alignment.
-            newFont.LineAlignment = StringAlignment.Center
+            textFormat.LineAlignment = StringAlignment.Center
 
             Dim fb As Brush
             If Not (_foreColor.IsEmpty) Then
@@ -98,13 +98,13 @@ Public Class ColorPanel
 
             Dim newRect As New RectangleF(sbdevent.Bounds.X, sbdevent.Bounds.Y, sbdevent.Bounds.Width, sbdevent.Bounds.Height)
 
-            sbdevent.Graphics.DrawString(Me.Text, _f, fb, newRect, newFont)
+            sbdevent.Graphics.DrawString(Me.Text, _f, fb, newRect, textFormat)
 
             ' The brushes and the string format are created on every paint and released here. The
             ' font is not disposed because it belongs to the panel or the event.
             fb.Dispose()
             bb.Dispose()
-            newFont.Dispose()
+            textFormat.Dispose()
 
         End If
     End Sub
