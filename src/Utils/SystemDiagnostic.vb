@@ -436,11 +436,10 @@ Namespace Utils
         ''' <returns>String connection status massage</returns>
         Public Function CheckInternetConnection(ByVal TargetSiteURL As String) As String
             Try
-                Dim target As String = TargetSiteURL
                 Dim Req As Net.WebRequest
                 ' New Uri throws on null or malformed text, and that error is reported the same
                 ' way as a network failure.
-                Req = Net.WebRequest.Create(New Uri(target))
+                Req = Net.WebRequest.Create(New Uri(TargetSiteURL))
                 Req.GetResponse().Close()
                 ' The trailing hyphen is part of the returned text.
                 Return "Internet Connection has been found-"

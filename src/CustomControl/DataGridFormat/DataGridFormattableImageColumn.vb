@@ -69,26 +69,24 @@ Public Class DataGridFormattableImageColumn
 
         ' A SetCellImageFormat handler must set ImageIndex for every row. With no handler, the
         ' index stays -1 and this line fails.
-        Dim EachImage As Bitmap = CType(_ImageList(args.ImageIndex), Bitmap)
+        Dim cellImage As Bitmap = CType(_ImageList(args.ImageIndex), Bitmap)
 
-        ' Point units are used for both the source bounds and DrawImage so the two rectangles
-        ' agree.
-        Dim unitTemp As GraphicsUnit = GraphicsUnit.Point
-        Dim srcRect As RectangleF = EachImage.GetBounds(unitTemp)
+        ' GetBounds sets pageUnit to the unit of the bounds it gives (pixels), and DrawImage is
+        ' given that same unit so the two rectangles agree.
+        Dim pageUnit As GraphicsUnit = GraphicsUnit.Point
+        Dim srcRect As RectangleF = cellImage.GetBounds(pageUnit)
 
-        Dim target As Rectangle = Rectangle.Empty
         Dim saveClip As Region = g.Clip
 
-        target = bounds
         ' Constrain drawing region
         ' to cell region
-        If Not (target.IsEmpty) Then
-            Dim destRect As New RectangleF(CType(target.X, Single), _
-             CType(target.Y, Single), _
-             CType(target.Width, Single), _
-             CType(target.Height, Single))
+        If Not (bounds.IsEmpty) Then
+            Dim destRect As New RectangleF(bounds.X, _
+             bounds.Y, _
+             bounds.Width, _
+             bounds.Height)
             ' Draw image scaled
-            g.DrawImage(EachImage, destRect, srcRect, unitTemp)
+            g.DrawImage(cellImage, destRect, srcRect, pageUnit)
         End If
         ' Restore the Graphics clip region
         g.Clip = saveClip
