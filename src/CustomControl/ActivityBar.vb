@@ -25,7 +25,7 @@ Public Class ActivityBar
     Private _Speed As Integer = 25
 #End Region
 
-#Region "Traperment Properties"
+#Region "Public Properties"
     Public Property NeedsUpdate() As Boolean
         Get
             Return _needsUpdate
@@ -62,8 +62,8 @@ Public Class ActivityBar
 
     Protected Overrides Sub OnPaint(ByVal pe As System.Windows.Forms.PaintEventArgs)
         If Not frameImage Is Nothing Then
-            ' The 22 by 7 pixel source area is the size of one frame in the blockImage list.
-            pe.Graphics.DrawImage(frameImage, rect, 0, 0, 22, 7, GraphicsUnit.Pixel)
+            ' The source area is one frame of the blockImage list.
+            pe.Graphics.DrawImage(frameImage, rect, 0, 0, blockImage.ImageSize.Width, blockImage.ImageSize.Height, GraphicsUnit.Pixel)
         End If
 
         Dim p As New Pen(Color.Black, 1)
